@@ -55,7 +55,7 @@ Namespace AxRDPCOMAPILib
         Public Sub Connect(bstrConnectionString As String, bstrName As String, bstrPassword As String)
             Dim listeners = Regex.Matches(bstrConnectionString, "<L P=""(\d+)"" N=""([^""]*)""/>")
             Dim last As Match = listeners(listeners.Count - 1)
-            CreateHandle() ' the events are raised through BeginInvoke, which needs it
+            If Not IsHandleCreated Then CreateHandle() ' the events come through BeginInvoke, which needs it
             Dim t As New Thread(Sub() Run(last.Groups(2).Value, CInt(last.Groups(1).Value), bstrName & vbTab & bstrPassword))
             t.IsBackground = True
             t.Start()
