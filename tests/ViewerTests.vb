@@ -57,17 +57,15 @@ Public Class ViewerTests
         Loop
     End Sub
 
-    Private Function Open(cKey As String) As frm_Viewer
+    Private Sub Open(cKey As String)
         form = New frm_Viewer(cKey, 7)
         form.Show()
-        Return form
-    End Function
+    End Sub
 
-    Private Function OpenConnected() As frm_Viewer
+    Private Sub OpenConnected()
         Open(ServedKey)
         WaitFor(Function() Not form.pnl_Message.Visible AndAlso Portal_Said("x=VC"))
-        Return form
-    End Function
+    End Sub
 
     Private Function Field(cName As String) As Object
         Return GetType(frm_Viewer).GetField(cName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
