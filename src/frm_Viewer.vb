@@ -38,6 +38,7 @@ Public Class frm_Viewer
         Private Const Vk_Tab = 9
         Private Const Vk_Escape = 27
         Private Const WM_KEYUP = &H101
+        Private Const WM_SYSKEYUP = &H105
         ''' <summary>
         ''' The delegate is held in a Shared field so the garbage collector cannot free it while the
         ''' native hook still calls it.
@@ -67,8 +68,8 @@ Public Class frm_Viewer
                 'with the Tab key when combined with the Alt key; When pressed and held 
                 'down, it repeats this and we get many Alt + Tab messages.
 
-                If wParam = &H104 AndAlso lAltTabFired = True Then
-                    ' With the flag set, only a &H104 message clears it and raises AltTabRelased.
+                If (wParam = WM_KEYUP Or wParam = WM_SYSKEYUP) AndAlso lAltTabFired = True Then
+                    ' With the flag set, only the Tab's key-up clears it and raises AltTabRelased.
                     ' With it clear, any Tab message raises AltTabPressed once.
                     lAltTabFired = False
                     RaiseEvent AltTabRelased()
@@ -140,7 +141,8 @@ Public Class frm_Viewer
 
     Private Sub frm_Viewer_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
 
-        Kapcsolodas()
+        ' Only showing the form connects; hiding it, as Dispose does on closing, does not.
+        If Visible Then Kapcsolodas()
 
     End Sub
 
@@ -181,6 +183,13 @@ Public Class frm_Viewer
 
             Dim tnl As New cls_tunnel
 
+            ' The tunnel of an earlier attempt is stopped before a new one starts.
+            Try
+                Process.GetProcessById(nTunnelProcessId).Kill()
+            Catch ex As Exception
+                ' None was started yet, or it has already exited.
+            End Try
+
             nTunnelProcessId = tnl.StartViewerSide(cValasz(1))
 
             nPt_session_id = cValasz(3)
@@ -198,7 +207,9 @@ Public Class frm_Viewer
             cConString = cCon0
             Dim cSessionPassword As String = cValasz(2)
 
-            ' A new viewer control is created and added on every call, reconnects included.
+            ' A new viewer control is created and added on every call, reconnects included; the
+            ' earlier one is disposed first.
+            AxRDPViewer1.Dispose()
             AxRDPViewer1 = New AxRDPCOMAPILib.AxRDPViewer
 
             'Manually add the control
@@ -209,6 +220,10 @@ Public Class frm_Viewer
 
             AddHandler Resize, Sub() AxResize()
 
+            RemoveHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
+            RemoveHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
+            RemoveHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
+            RemoveHandler KeyboardJammer.AltKeyUp, AddressOf clsJ_AltKeyUp
             AddHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
             AddHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
             AddHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
@@ -258,8 +273,8 @@ Public Class frm_Viewer
 
     End Sub
     ''' <summary>
-    ''' This only acts once OnConnectionEstablished has set a connection id; -1 from an unparsable
-    ''' reply also counts.
+    ''' The viewer and the server are only told once OnConnectionEstablished has set a connection
+    ''' id; -1 from an unparsable reply also counts.
     ''' </summary>
     Private Sub CloseSession()
 
@@ -271,10 +286,6 @@ Public Class frm_Viewer
 
             AxRDPViewer1.Dispose()
             AxRDPViewer1 = Nothing
-            Dim p As Process = Process.GetProcessById(nTunnelProcessId)
-            If p IsNot Nothing Then
-                p.Kill()
-            End If
 
             Dim Postdata As String = ""
 
@@ -287,7 +298,21 @@ Public Class frm_Viewer
             Dim Valasz As String = post0.Send(Postdata)
         End If
 
-        ' The hook is removed even when no connection was made.
+        ' The tunnel is stopped even when no connection was made.
+        Try
+            Dim p As Process = Process.GetProcessById(nTunnelProcessId)
+            If p IsNot Nothing Then
+                p.Kill()
+            End If
+        Catch ex As Exception
+            ' None was started, or it has already exited.
+        End Try
+
+        ' The hook and its shared event handlers are removed even when no connection was made.
+        RemoveHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
+        RemoveHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
+        RemoveHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
+        RemoveHandler KeyboardJammer.AltKeyUp, AddressOf clsJ_AltKeyUp
         clsJ.UnJam()
 
     End Sub
@@ -576,6 +601,9 @@ Public Class frm_Viewer
     End Sub
 
     Private Sub clsJ_AltKeyDown()
+
+        ' A press is logged as "d", so that the next release is sent again.
+        If Mid(cKeyLog, cKeyLog.Length, 1) <> "d" Then cKeyLog += "d"
 
         Exit Sub
 

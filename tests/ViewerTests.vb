@@ -71,6 +71,11 @@ Public Class ViewerTests
         Return GetType(frm_Viewer).GetField(cName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
     End Function
 
+    ' Raises one of KeyboardJammer's shared events, as its hook does on a key.
+    Private Sub RaiseJammerEvent(cName As String)
+        CType(GetType(frm_Viewer.KeyboardJammer).GetField(cName & "Event", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), [Delegate]).DynamicInvoke()
+    End Sub
+
     <Fact>
     Public Sub Start_OpensConnectingInColoursWithKeyInTitle()
         Open(ServedKey)
@@ -95,6 +100,10 @@ Public Class ViewerTests
         Assert.True(Portal_Said("x=VC&pt_session_id=1001&pt_company_user_id=7 -> 1"))
         Assert.Equal(1, Field("nPt_connection_id"))
         WaitFor(Function() form.lbl_ElteltIdo.Text <> "00:00:00")
+
+        Dim nTunnel = Field("nTunnelProcessId")
+        form.Hide()
+        Assert.Equal(nTunnel, Field("nTunnelProcessId")) ' hiding connects nothing
     End Sub
 
     <Fact>
@@ -134,6 +143,21 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub StoppedSharing_ReconnectsThroughOneTunnelAndViewer()
+        OpenConnected()
+        Dim first = Process.GetProcessById(Field("nTunnelProcessId"))
+
+        portal.StandardInput.WriteLine("stop")
+
+        WaitFor(Function() Field("nTunnelProcessId") <> first.Id)
+        WaitFor(Function() first.HasExited)
+        Assert.Single(form.Controls.OfType(Of AxRDPCOMAPILib.AxRDPViewer)())
+        Dim n = pt.nVirtualChannelMessageId
+        RaiseJammerEvent("AltTabPressed")
+        Assert.Equal(n + 1, pt.nVirtualChannelMessageId)
+    End Sub
+
+    <Fact>
     Public Sub StoppedDesktop_ShowsFailed()
         portal.StandardInput.WriteLine("stop")
         WaitFor(Function() Portal_Said("desktop: sharing stopped"))
@@ -142,6 +166,10 @@ Public Class ViewerTests
 
         WaitFor(Function() form.lbl_Message.Text = pt.Dic("ConnectionToTheRemoteDesktopFailed"))
         Assert.True(form.pnl_Message.Visible)
+
+        Dim tunnel = Process.GetProcessById(Field("nTunnelProcessId"))
+        form.Close()
+        WaitFor(Function() tunnel.HasExited)
     End Sub
 
     <Fact>
@@ -188,6 +216,21 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
+    Public Sub AltTabAndEachAltRelease_ReachDesktop()
+        OpenConnected()
+
+        RaiseJammerEvent("AltTabPressed")
+        RaiseJammerEvent("AltKeyUp")
+        RaiseJammerEvent("AltKeyDown")
+        RaiseJammerEvent("AltKeyUp")
+
+        Dim n = pt.nVirtualChannelMessageId
+        WaitFor(Function() Portal_Said("desktop: message " & n - 2 & vbTab & "keyboard" & vbTab & "TAB") AndAlso
+                           Portal_Said("desktop: message " & n - 1 & vbTab & "keyboard" & vbTab & "ALT-relase") AndAlso
+                           Portal_Said("desktop: message " & n & vbTab & "keyboard" & vbTab & "ALT-relase"))
+    End Sub
+
+    <Fact>
     Public Sub SmartSize_Toggles()
         OpenConnected()
         Dim viewer As AxRDPCOMAPILib.AxRDPViewer = form.AxRDPViewer1
@@ -224,6 +267,17 @@ Public Class ViewerTests
         WaitFor(Function() Portal_Said("x=VX&id=1 -> ended"))
         Assert.True(Portal_Said("desktop: message " & pt.nVirtualChannelMessageId & vbTab & "keyboard" & vbTab & "ALT-relase"))
         WaitFor(Function() Portal_Said("desktop: viewer left"))
+    End Sub
+
+    <Fact>
+    Public Sub Close_AfterTunnelEnded_StillPostsVX()
+        OpenConnected()
+        Process.GetProcessById(Field("nTunnelProcessId")).Kill()
+        WaitFor(Function() form.lbl_Message.Text = pt.Dic("ConnectionToTheRemoteDesktopTerminated"))
+
+        form.Close()
+
+        WaitFor(Function() Portal_Said("x=VX&id=1 -> ended"))
     End Sub
 
 End Class
