@@ -515,7 +515,7 @@ Public Class frm_Viewer
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles cmd_SmartSize.Click
+    Private Sub cmd_SmartSize_Click(sender As Object, e As EventArgs) Handles cmd_SmartSize.Click
 
         AxRDPViewer1.SmartSizing = Not AxRDPViewer1.SmartSizing
 
