@@ -108,7 +108,7 @@ Public Class frm_Viewer
         End Sub
 
         Public Sub UnJam()
-            Dim Res = UnhookWindowsHookEx(HookId)
+            UnhookWindowsHookEx(HookId)
             ' Zero marks the hook as removed so that the next Jam installs it again.
             HookId = 0
         End Sub
@@ -295,15 +295,12 @@ Public Class frm_Viewer
 
             Postdata += "&id=" & nPt_connection_id
 
-            Dim Valasz As String = post0.Send(Postdata)
+            post0.Send(Postdata)
         End If
 
         ' The tunnel is stopped even when no connection was made.
         Try
-            Dim p As Process = Process.GetProcessById(nTunnelProcessId)
-            If p IsNot Nothing Then
-                p.Kill()
-            End If
+            Process.GetProcessById(nTunnelProcessId).Kill()
         Catch ex As Exception
             ' None was started, or it has already exited.
         End Try
@@ -545,13 +542,10 @@ Public Class frm_Viewer
         ' The count is Static, so it carries over between reconnect periods. With the 1000 ms
         ' interval, a reconnect is tried on ticks 3, 6, 9 and so on, about every three seconds.
         Static nTryCount As Integer = 0
-        Dim c As String
 
         nTryCount = nTryCount + 1
 
-        c = pt.Dic("TryingToReconnect")
-
-        Message(c)
+        Message(pt.Dic("TryingToReconnect"))
 
         If nTryCount Mod 3 = 0 Then
             Kapcsolodas()
