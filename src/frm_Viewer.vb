@@ -102,8 +102,6 @@ Public Class frm_Viewer
             If HookId = 0 Then ' Hook not yet installed so set it
                 HookDelegate = AddressOf KeyBoardHookProc
                 HookId = SetWindowsHookEx(Wh_Keyboard_LL, HookDelegate, Marshal.GetHINSTANCE(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0)), 0)
-                If HookId = 0 Then
-                End If
             End If
         End Sub
 
@@ -228,13 +226,6 @@ Public Class frm_Viewer
             AddHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
             AddHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
             AddHandler KeyboardJammer.AltKeyUp, AddressOf clsJ_AltKeyUp
-
-            Try
-
-            Catch ex As Exception
-                MessageBox.Show(ex.Message)
-
-            End Try
 
             AddHandler AxRDPViewer1.OnConnectionEstablished, AddressOf axRDPViewer1_OnConnectionEstablished
             AddHandler AxRDPViewer1.OnConnectionTerminated, AddressOf axRDPViewer1_OnConnectionTerminated
@@ -424,7 +415,6 @@ Public Class frm_Viewer
 
     Private Sub frm_Viewer_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         pnl_Menu.Top = 0
-        ' For example, (856 - 296) / 2 = 280.
         pnl_Menu.Left = (Me.Width - pnl_Menu.Width) / 2
         pnl_Menu.BringToFront()
 
