@@ -182,11 +182,7 @@ Public Class frm_Viewer
             Dim tnl As New cls_tunnel
 
             ' The tunnel of an earlier attempt is stopped before a new one starts.
-            Try
-                Process.GetProcessById(nTunnelProcessId).Kill()
-            Catch ex As Exception
-                ' None was started yet, or it has already exited.
-            End Try
+            StopTunnel()
 
             nTunnelProcessId = tnl.StartViewerSide(cValasz(1))
 
@@ -218,10 +214,7 @@ Public Class frm_Viewer
 
             AddHandler Resize, Sub() AxResize()
 
-            RemoveHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
-            RemoveHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
-            RemoveHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
-            RemoveHandler KeyboardJammer.AltKeyUp, AddressOf clsJ_AltKeyUp
+            RemoveJammerHandlers()
             AddHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
             AddHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
             AddHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
@@ -289,20 +282,28 @@ Public Class frm_Viewer
             post0.Send(Postdata)
         End If
 
-        ' The tunnel is stopped even when no connection was made.
+        ' The tunnel is stopped, and the hook and its shared event handlers removed, even when no
+        ' connection was made.
+        StopTunnel()
+        RemoveJammerHandlers()
+        clsJ.UnJam()
+
+    End Sub
+
+    Private Sub StopTunnel()
         Try
             Process.GetProcessById(nTunnelProcessId).Kill()
         Catch ex As Exception
-            ' None was started, or it has already exited.
+            ' None was started yet, or it has already exited.
         End Try
+    End Sub
 
-        ' The hook and its shared event handlers are removed even when no connection was made.
+    ' Removing them before they are added again keeps each handler to one, reconnects included.
+    Private Sub RemoveJammerHandlers()
         RemoveHandler KeyboardJammer.AltTabPressed, AddressOf clsJ_AltTabPressed
         RemoveHandler KeyboardJammer.AltTabRelased, AddressOf clsJ_AltTabRelased
         RemoveHandler KeyboardJammer.AltKeyDown, AddressOf clsJ_AltKeyDown
         RemoveHandler KeyboardJammer.AltKeyUp, AddressOf clsJ_AltKeyUp
-        clsJ.UnJam()
-
     End Sub
 
     ''' <summary>
